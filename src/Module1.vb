@@ -17,7 +17,7 @@ Module Module1
             Dim r As System.Data.SqlClient.SqlDataReader = cmd.ExecuteReader()
 
             ' Statistics can be retrieved at any time.
-            Dim hash As Hashtable = con.RetrieveStatistics()
+            Dim hash As IDictionary = con.RetrieveStatistics()
             ' Hashtable order is unspecified, so the counters may print in any order.
             i = hash.GetEnumerator()
             While (i.MoveNext())
