@@ -25,7 +25,6 @@ Module Module1
             End While
 
             con.ResetStatistics()
-            Exit Try
         Catch ex As Exception
             Console.WriteLine(ex.Message)
             Console.WriteLine(ex.StackTrace)
